@@ -1,6 +1,14 @@
 Imports System.Data.SqlClient
 
 Module modGlobal
+    ''' <summary>
+    ''' The start: runs the main window.
+    ''' </summary>
+    Sub Main()
+        Application.EnableVisualStyles()
+        Application.Run(New FrmMain)
+    End Sub
+
     Public gstrError As String = ""
     Public gclsSLSettings As New ClsGlobalSettings
 
