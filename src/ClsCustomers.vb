@@ -63,9 +63,9 @@ Public Class ClsCustomers
             ' 999999 means the company ID has not been set. Both the table name and the cloud
             ' query depend on it, so stop here.
             If gclsSLSettings.IntCompanyID = 999999 Then Throw New Exception("Company ID has not been set, this can be done from the Database screen.")
-            ' The cloud is tried first, with the company ID passed as the query's hash key value.
-            ' The database is read only when the cloud is off or the cloud load returns False.
-            If gclsSLSettings.BlnUseCloud Then blnOK = LoadFromCloud(gclsSLSettings.IntCompanyID)
+            ' The cloud is tried first, scanning the whole per-company table. The database is read
+            ' only when the cloud is off or the cloud load returns False.
+            If gclsSLSettings.BlnUseCloud Then blnOK = LoadFromCloud()
             If Not blnOK Then blnOK = LoadFromSupplyLogic()
             Return blnOK
         Catch ex As Exception

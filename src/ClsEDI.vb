@@ -99,7 +99,7 @@ Public Class ClsEDI
             Select Case mstrSelectedFormat
                 Case "CDR Simple CSV"
 
-                Case "ASCII Fixed Width"
+                Case "GTIN Compliant-ASCII Fixed Width"
 
                 Case Else
                     Throw New Exception("Format not defined: " & mstrSelectedFormat)
@@ -128,7 +128,6 @@ Public Class ClsEDI
         Dim dtrReader As SqlClient.SqlDataReader
         Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
         Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
-        Dim strError As String = ""
         Try
             'Connect to database
             Try
@@ -229,7 +228,6 @@ Public Class ClsEDI
         Dim dtrReader As SqlClient.SqlDataReader
         Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
         Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
-        Dim strError As String = ""
         Try
             'Connect to database
             Try
@@ -313,7 +311,6 @@ Public Class ClsEDI
         'Declarations
         Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
         Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
-        Dim strError As String = ""
         Try
             'Connect to database
             Try
@@ -464,7 +461,6 @@ Public Class ClsEDI
         Dim dtrReader As SqlClient.SqlDataReader
         Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
         Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
-        Dim strError As String = ""
         Try
             'Connect to database
             Try

@@ -30,6 +30,7 @@ Partial Class FrmMain
         Me.CompanyToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CustomersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EDIToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ProductToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.lbxDatabase = New System.Windows.Forms.ListBox()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
@@ -76,7 +77,7 @@ Partial Class FrmMain
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingsToolStripMenuItem, Me.ProductToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(1353, 24)
@@ -113,6 +114,12 @@ Partial Class FrmMain
         Me.EDIToolStripMenuItem.Name = "EDIToolStripMenuItem"
         Me.EDIToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
         Me.EDIToolStripMenuItem.Text = "EDI"
+        '
+        'ProductToolStripMenuItem
+        '
+        Me.ProductToolStripMenuItem.Name = "ProductToolStripMenuItem"
+        Me.ProductToolStripMenuItem.Size = New System.Drawing.Size(61, 20)
+        Me.ProductToolStripMenuItem.Text = "Product"
         '
         'GroupBox1
         '
@@ -492,4 +499,5 @@ Partial Class FrmMain
     Friend WithEvents lblProcessingMessage As Label
     Friend WithEvents BtnRefreshUnsent As Button
     Friend WithEvents BtnRefreshSent As Button
+    Friend WithEvents ProductToolStripMenuItem As ToolStripMenuItem
 End Class

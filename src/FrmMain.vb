@@ -186,6 +186,14 @@ Public Class FrmMain
         LoadCompanySettings()
     End Sub
 
+    Private Sub ProductToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProductToolStripMenuItem.Click
+        Dim lfrmForm As New FrmProduct
+
+        lfrmForm.ShowDialog()
+
+        lfrmForm.Close()
+    End Sub
+
     Private Sub LoadCompanySettings()
 
         Try

@@ -101,8 +101,9 @@ Public Class FrmCompany
 #Region "Form Methods"
 
     ''' <summary>
-    ''' The cloud group is disabled only after the SupplyLogic load succeeds, and enabled again only
-    ''' after the cloud load succeeds.
+    ''' The cloud group is disabled only after the SupplyLogic load succeeds, and enabled again when
+    ''' the cloud is in use, before the cloud load, so that a company not yet in the cloud can be
+    ''' exported.
     ''' </summary>
     Private Sub FrmCompany_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -123,14 +124,14 @@ Public Class FrmCompany
             ' If using the cloud, load the data in the grid
             If gclsSLSettings.BlnUseCloud Then
 
+                ' Allow access
+                grpCloud.Enabled = True
+
                 ' Load the data from the cloud
                 If Not mobjCompany.LoadFromCloud(gclsSLSettings.IntCompanyID) Then Throw New Exception(mobjCompany.StrLog)
 
                 ' Display the results
                 rtbDy.Text = mobjCompany.StrResult
-
-                ' Allow access
-                grpCloud.Enabled = True
 
             End If
 

@@ -72,21 +72,41 @@ Module modHarness
         Return objForm
     End Function
 
-    Function Find(Of T As Control)(pobjForm As Form, pstrName As String) As T
-        Return CType(pobjForm.Controls.Find(pstrName, True)(0), T)
+    Function ListItems(pobjList As ListBox) As String()
+        Return pobjList.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray
     End Function
 
-    Function ListItems(pobjForm As Form, pstrName As String) As String()
-        Return Find(Of ListBox)(pobjForm, pstrName).Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray
+    Function Column(pobjGrid As DataGridView, pstrColumn As String) As String()
+        Return CType(pobjGrid.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(pstrColumn).ToString).ToArray
     End Function
 
-    Sub ClickMenu(pobjForm As Form, pstrItem As String)
-        For Each objTop As ToolStripMenuItem In pobjForm.MainMenuStrip.Items
-            For Each objItem As ToolStripItem In objTop.DropDownItems
-                If objItem.Text = pstrItem Then objItem.PerformClick()
-            Next
-        Next
+    ''' <summary>
+    ''' Opens the main window's menu item, handing the modal form that it shows to pAction.
+    ''' </summary>
+    Sub OpenMenu(pobjItem As ToolStripMenuItem, pAction As Action(Of Form))
+        OnNextModal(pAction)
+        pobjItem.PerformClick()
     End Sub
+
+    ''' <summary>
+    ''' Deletes a cloud table from the local DynamoDB, if it is there.
+    ''' </summary>
+    Sub DropTable(pstrTable As String)
+        Try
+            Dim objClient As New Amazon.DynamoDBv2.AmazonDynamoDBClient(Amazon.RegionEndpoint.USEast1)
+            objClient.DeleteTable(pstrTable)
+        Catch ex As Amazon.DynamoDBv2.Model.ResourceNotFoundException
+        End Try
+    End Sub
+
+    Function SqlValue(pstrSql As String) As Object
+        Using objDb As New SqliteConnection("Data Source=" & Environment.GetEnvironmentVariable("SUPPLYLOGIC_DB"))
+            objDb.Open()
+            Using objCmd As New SqliteCommand(pstrSql, objDb)
+                Return objCmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
 
     ''' <summary>
     ''' Runs pAction on the next modal form (a dialog or a message box) once it has opened, then

@@ -1,0 +1,57 @@
+''' <summary>
+''' The program's database reads and writes, through its own classes and the SQL Server stand-in.
+''' </summary>
+Public Class DatabaseTests
+    Public Sub New()
+        StoreSettings()
+        SeedDatabase()
+    End Sub
+
+    Private Function OrderIDs(pdtOrders As DataTable) As String()
+        Return pdtOrders.Rows.Cast(Of DataRow).Select(Function(r) r("OrderID").ToString).ToArray
+    End Function
+
+    <Fact>
+    Public Sub UnsentAndSentListsHoldInvoicedOrdersOfActiveEdiCustomers()
+        Dim objEDI As New ClsEDI
+        Assert.True(objEDI.LoadUnsentInvoiceData())
+        Assert.Equal({"9001", "9002"}, OrderIDs(objEDI.DtUnsentSOs))
+        Assert.True(objEDI.LoadSentInvoiceData())
+        Assert.Equal({"9004"}, OrderIDs(objEDI.DtSentSOs))
+    End Sub
+
+    <Fact>
+    Public Sub StampingMovesTheOrderToTheSentList()
+        Dim objEDI As New ClsEDI
+        Assert.True(objEDI.InternalUpdateOrder(9001))
+        objEDI.LoadUnsentInvoiceData()
+        objEDI.LoadSentInvoiceData()
+        Assert.Equal({"9002"}, OrderIDs(objEDI.DtUnsentSOs))
+        Assert.Equal({"9004", "9001"}, OrderIDs(objEDI.DtSentSOs))
+    End Sub
+
+    <Fact>
+    Public Sub CustomersAreActiveEdiCustomersInNameOrderWithDefaults()
+        Dim objCustomers As New ClsCustomers
+        Assert.True(objCustomers.Load())
+        Dim objList As ClsCustomer() = objCustomers.ObjCustomers.Cast(Of ClsCustomer).ToArray
+        Assert.Equal({"Alpha Foods", "Mid Deli", "Zeta Mart"}, objList.Select(Function(c) c.StrCustomer))
+        Assert.Equal("TX", objList(0).StrState)
+        Assert.Equal("Suite 2", objList(0).StrAddress2)
+        Dim objDefaults As ClsCustomer = objList(1)
+        Assert.Equal({"none", "none", "none", "XX", "99999", "9999999999", "none"},
+                     {objDefaults.StrContact, objDefaults.StrAddress1, objDefaults.StrAddress2, objDefaults.StrState, objDefaults.StrPostalCode, objDefaults.StrPhone, objDefaults.StrEmail})
+    End Sub
+
+    <Fact>
+    Public Sub FailingStatementReachesTheLog()
+        ExecuteSql("alter table salesorder rename to salesorder_away")
+        Try
+            Dim objEDI As New ClsEDI
+            Assert.False(objEDI.LoadUnsentInvoiceData())
+            Assert.Contains("no such table", objEDI.StrLog)
+        Finally
+            ExecuteSql("alter table salesorder_away rename to salesorder")
+        End Try
+    End Sub
+End Class
