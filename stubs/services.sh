@@ -27,7 +27,7 @@ cd - > /dev/null
 for port in 8000 8005 4568 1433; do
   for _ in $(seq 100); do (echo > /dev/tcp/127.0.0.1/$port) 2> /dev/null && break; sleep 0.2; done
 done
-stop_services() { kill "${services_pids[@]}" 2> /dev/null; wait "${services_pids[@]}" 2> /dev/null; true; }
+stop_services() { kill "${services_pids[@]}" 2> /dev/null || true; wait "${services_pids[@]}" 2> /dev/null || true; }
 export AWS_ENDPOINT_URL_DYNAMODB=http://127.0.0.1:8000
 export AWS_ENDPOINT_URL_SES=http://127.0.0.1:8005
 export AWS_ENDPOINT_URL_S3=http://127.0.0.1:4568
