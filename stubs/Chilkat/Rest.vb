@@ -160,8 +160,9 @@ Public Class Rest
             Dim objRequest As HttpWebRequest = CType(WebRequest.Create(objUri), HttpWebRequest)
             objRequest.Method = pstrVerb
             objRequest.ServicePoint.Expect100Continue = False
-            objRequest.Host = If(Host <> "", Host, objUri.Authority)
-            Sign(objRequest, objUri.AbsolutePath, If(pbytBody, New Byte() {}))
+            Dim strHost As String = If(Host <> "", Host, objUri.Authority)
+            objRequest.Host = strHost
+            Sign(objRequest, strHost, objUri.AbsolutePath, If(pbytBody, New Byte() {}))
             If pbytBody IsNot Nothing Then
                 objRequest.ContentType = "application/x-www-form-urlencoded; charset=utf-8"
                 objRequest.ContentLength = pbytBody.Length
@@ -191,12 +192,12 @@ Public Class Rest
     ''' Adds x-amz-date (and x-amz-content-sha256 for S3) and the AWS Signature Version 4
     ''' Authorization header, signing the host, those headers and the payload.
     ''' </summary>
-    Private Sub Sign(pobjRequest As HttpWebRequest, pstrPath As String, pbytBody As Byte())
+    Private Sub Sign(pobjRequest As HttpWebRequest, pstrHost As String, pstrPath As String, pbytBody As Byte())
         Dim dtNow As DateTime = DateTime.UtcNow
         Dim strAmzDate As String = dtNow.ToString("yyyyMMdd\THHmmss\Z", Globalization.CultureInfo.InvariantCulture)
         Dim strDate As String = strAmzDate.Substring(0, 8)
         Dim strPayloadHash As String = ToHex(SHA256.Create().ComputeHash(pbytBody))
-        Dim strHeaders As String = "host:" & pobjRequest.Host & vbLf
+        Dim strHeaders As String = "host:" & pstrHost & vbLf
         Dim strSigned As String = "host"
         If mobjAuth.ServiceName.ToLowerInvariant = "s3" Then
             pobjRequest.Headers.Add("x-amz-content-sha256", strPayloadHash)
