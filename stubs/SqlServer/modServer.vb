@@ -51,11 +51,6 @@ Module modServer
                             SendMessage(objStream, Batch(objDb, bytMessage))
                         Case &H3
                             SendMessage(objStream, Rpc(objDb, bytMessage))
-                        Case &H6
-                            ' Attention: acknowledge the cancel.
-                            Dim objOut As New MemoryStream
-                            WriteDone(New BinaryWriter(objOut), &HFD, &H20, 0, 0)
-                            SendMessage(objStream, objOut.ToArray)
                     End Select
                 Loop
             End Using
@@ -162,8 +157,7 @@ Module modServer
         Dim r As New BinaryReader(New MemoryStream(pbytMessage))
         r.ReadBytes(r.ReadInt32() - 4)
         Dim intNameLength As Integer = r.ReadUInt16()
-        Dim strProc As String = If(intNameLength = &HFFFF, "#" & r.ReadUInt16(), Encoding.Unicode.GetString(r.ReadBytes(intNameLength * 2)))
-        r.ReadUInt16()
+        r.ReadBytes(If(intNameLength = &HFFFF, 2, intNameLength * 2) + 2)
         Dim lstValues As New List(Of Object)
         Dim lstParams As New List(Of SqliteParameter)
         While r.BaseStream.Position < r.BaseStream.Length
@@ -173,9 +167,6 @@ Module modServer
             If lstValues.Count >= 2 Then lstParams.Add(New SqliteParameter(strName, objValue))
             lstValues.Add(objValue)
         End While
-        If strProc <> "#10" AndAlso strProc.ToLowerInvariant <> "sp_executesql" Then
-            Return Execute(pobjDb, "select raise(fail, 'only sp_executesql is served')", lstParams, True)
-        End If
         Return Execute(pobjDb, CStr(lstValues(0)), lstParams, True)
     End Function
 
@@ -185,39 +176,22 @@ Module modServer
     Private Function ReadValue(r As BinaryReader) As Object
         Dim bytType As Byte = r.ReadByte()
         Select Case bytType
-            Case &H26, &H68, &H6D
-                ' INTN, BITN, FLTN
+            Case &H26
+                ' INTN
                 r.ReadByte()
-                Dim intLength As Integer = r.ReadByte()
-                Select Case If(bytType = &H6D, -intLength, intLength)
+                Select Case r.ReadByte()
                     Case 0 : Return DBNull.Value
                     Case 1 : Return CLng(r.ReadByte())
                     Case 2 : Return CLng(r.ReadInt16())
                     Case 4 : Return CLng(r.ReadInt32())
-                    Case 8 : Return r.ReadInt64()
-                    Case -4 : Return CDbl(r.ReadSingle())
-                    Case Else : Return r.ReadDouble()
+                    Case Else : Return r.ReadInt64()
                 End Select
-            Case &HE7, &HEF, &HA7, &HAF
-                ' NVARCHAR, NCHAR, VARCHAR, CHAR; a maximum length of &HFFFF marks the chunked form.
-                Dim intMax As Integer = r.ReadUInt16()
-                r.ReadBytes(5)
-                Dim bytData As Byte()
-                If intMax = &HFFFF Then
-                    If r.ReadUInt64() = UInt64.MaxValue Then Return DBNull.Value
-                    Dim objData As New MemoryStream
-                    Do
-                        Dim intChunk As Integer = r.ReadInt32()
-                        If intChunk = 0 Then Exit Do
-                        objData.Write(r.ReadBytes(intChunk), 0, intChunk)
-                    Loop
-                    bytData = objData.ToArray
-                Else
-                    Dim intLength As Integer = r.ReadUInt16()
-                    If intLength = &HFFFF Then Return DBNull.Value
-                    bytData = r.ReadBytes(intLength)
-                End If
-                Return If(bytType = &HE7 OrElse bytType = &HEF, Encoding.Unicode.GetString(bytData), Encoding.GetEncoding(1252).GetString(bytData))
+            Case &HE7
+                ' NVARCHAR: maximum length, collation, then the value's length and text.
+                r.ReadBytes(7)
+                Dim intLength As Integer = r.ReadUInt16()
+                If intLength = &HFFFF Then Return DBNull.Value
+                Return Encoding.Unicode.GetString(r.ReadBytes(intLength))
             Case Else
                 Throw New NotSupportedException("Parameter type not served: " & bytType)
         End Select
@@ -251,8 +225,7 @@ Module modServer
                             w.Write(0)
                             w.Write(CUShort(1))
                             Select Case strKinds(intCol)
-                                Case "int" : w.Write(New Byte() {&H26, 4})
-                                Case "bigint" : w.Write(New Byte() {&H26, 8})
+                                Case "int" : w.Write(New Byte() {&H26, 8})
                                 Case "float" : w.Write(New Byte() {&H6D, 8})
                                 Case "date" : w.Write(New Byte() {&H6F, 8})
                                 Case Else : w.Write(New Byte() {&HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34})
@@ -291,19 +264,18 @@ Module modServer
     End Function
 
     ''' <summary>
-    ''' A column is int, bigint, float or date when all its values are of that kind (the numeric kinds
-    ''' mix to the widest of them), and text otherwise.
+    ''' A column is int, float or date when all its values are of that kind (int and float mix to
+    ''' float), and text otherwise.
     ''' </summary>
     Private Function ColumnKinds(plstRows As List(Of Object()), pintCount As Integer) As String()
-        Dim strNumeric As String() = {"int", "bigint", "float"}
+        Dim strNumeric As String() = {"int", "float"}
         Dim strKinds(pintCount - 1) As String
         For Each objRow As Object() In plstRows
             For intCol As Integer = 0 To pintCount - 1
                 Dim strKind As String
                 Select Case Type.GetTypeCode(objRow(intCol).GetType)
                     Case TypeCode.DBNull : Continue For
-                    Case TypeCode.Boolean, TypeCode.Byte, TypeCode.Int16, TypeCode.Int32 : strKind = "int"
-                    Case TypeCode.Int64 : strKind = If(CLng(objRow(intCol)) >= Integer.MinValue AndAlso CLng(objRow(intCol)) <= Integer.MaxValue, "int", "bigint")
+                    Case TypeCode.Boolean, TypeCode.Byte, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64 : strKind = "int"
                     Case TypeCode.Single, TypeCode.Double, TypeCode.Decimal : strKind = "float"
                     Case TypeCode.DateTime : strKind = "date"
                     Case Else : strKind = "text"
@@ -311,7 +283,7 @@ Module modServer
                 If strKinds(intCol) Is Nothing OrElse strKinds(intCol) = strKind Then
                     strKinds(intCol) = strKind
                 ElseIf strNumeric.Contains(strKinds(intCol)) AndAlso strNumeric.Contains(strKind) Then
-                    strKinds(intCol) = strNumeric(Math.Max(Array.IndexOf(strNumeric, strKinds(intCol)), Array.IndexOf(strNumeric, strKind)))
+                    strKinds(intCol) = "float"
                 Else
                     strKinds(intCol) = "text"
                 End If
@@ -327,9 +299,6 @@ Module modServer
         End If
         Select Case pstrKind
             Case "int"
-                w.Write(CByte(4))
-                w.Write(Convert.ToInt32(pobjValue))
-            Case "bigint"
                 w.Write(CByte(8))
                 w.Write(Convert.ToInt64(pobjValue))
             Case "float"
