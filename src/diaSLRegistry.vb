@@ -7,21 +7,6 @@ Public Class diaSLRegistry
     Private mstrError As String = ""
     Private mstrLog As String = ""
 
-    Public Property StrError As String
-        Get
-            Return mstrError
-        End Get
-        Set(value As String)
-            mstrError = value
-        End Set
-    End Property
-
-    Public ReadOnly Property StrLog As String
-        Get
-            Return mstrLog
-        End Get
-    End Property
-
     Private Function AddToLog(pstrMessage As String) As Boolean
         Try
             rtbLog.Text += pstrMessage + vbNewLine

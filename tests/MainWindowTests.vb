@@ -10,6 +10,15 @@ Public Class MainWindowTests
         ClearSes()
     End Sub
 
+    ''' <summary>
+    ''' Starts the timer, pumps until the cycle's last task has filled the sent grid, and stops it.
+    ''' </summary>
+    Private Sub RunOneCycle(pobjMain As FrmMain)
+        pobjMain.btnStartTimer.PerformClick()
+        Assert.True(PumpUntil(Function() pobjMain.dgSent.DataSource IsNot Nothing))
+        pobjMain.btnStopTimer.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub StartShowsTheStoredDatabaseSettings()
         Using objMain As FrmMain = OpenMain()
@@ -150,6 +159,7 @@ Public Class MainWindowTests
             Assert.True(objMain.Timer1.Enabled)
             Assert.Equal(1000, objMain.Timer1.Interval)
             Assert.False(objMain.btnStartTimer.Enabled)
+            Assert.True(objMain.btnStopTimer.Enabled)
             Assert.True(PumpUntil(Function() objMain.dgSent.DataSource IsNot Nothing))
             objMain.btnStopTimer.PerformClick()
             Assert.False(objMain.Timer1.Enabled)
@@ -170,9 +180,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub LockedSchedulerSendsAndStampsNothing()
         Using objMain As FrmMain = OpenMain()
-            objMain.btnStartTimer.PerformClick()
-            Assert.True(PumpUntil(Function() objMain.dgSent.DataSource IsNot Nothing))
-            objMain.btnStopTimer.PerformClick()
+            RunOneCycle(objMain)
             Assert.Contains("Could Not email file.", objMain.rtbLog.Text)
             Assert.Equal({"9004"}, Column(objMain.dgSent, "OrderID"))
         End Using
@@ -185,9 +193,7 @@ Public Class MainWindowTests
         Chilkat.Global.BlnUnlockedByTest = True
         Using objMain As FrmMain = OpenMain()
             objMain.clbTasks.SetItemChecked(1, False)
-            objMain.btnStartTimer.PerformClick()
-            Assert.True(PumpUntil(Function() objMain.dgSent.DataSource IsNot Nothing))
-            objMain.btnStopTimer.PerformClick()
+            RunOneCycle(objMain)
             Assert.Equal({"9001", "9002"}, Column(objMain.dgUnsent, "OrderID"))
             Assert.Equal({"9004"}, Column(objMain.dgSent, "OrderID"))
         End Using
