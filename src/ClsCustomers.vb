@@ -148,6 +148,7 @@ Public Class ClsCustomers
                 ' The SQL path replaces the collection. The cloud paths append to it instead.
                 If mcol IsNot Nothing Then mcol = Nothing
                 mcol = New Collection
+                mstrResult = ""
                 For Each oRow In mdtSL.Rows
                     oJson = FillDocument(oRow)
                     Dim oNew As New ClsCustomer
@@ -177,6 +178,7 @@ Public Class ClsCustomers
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
+            oCnn.Close()
             Return False
         End Try
     End Function

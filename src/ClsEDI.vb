@@ -210,6 +210,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
+            cnnAwsSnapshotSQL.Close()
             Return False
         End Try
 
@@ -296,6 +297,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
+            cnnAwsSnapshotSQL.Close()
             Return False
         End Try
 
@@ -359,12 +361,14 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
+            cnnAwsSnapshotSQL.Close()
             Return False
         End Try
     End Function
     ''' <summary>
     ''' Writes the CSV to c:\SL\Copy under the given name and returns the full path. On an exception
-    ''' it returns an empty string. Only company 170614 produces a file.
+    ''' it returns an empty string. Only company 170614 produces a file; any other gets an empty
+    ''' string too.
     ''' </summary>
     Public Function CreateFile(pintCompanyID As Integer, pintOrderID As Integer, pstrFilename As String) As String
         Try
@@ -387,7 +391,7 @@ Public Class ClsEDI
                         Return strPathFile
                     End If
                 Case Else
-                    Return False
+                    Return ""
 
             End Select
         Catch ex As Exception
@@ -410,7 +414,8 @@ Public Class ClsEDI
 
             End Select
         Catch ex As Exception
-            AddToLog(ex.Message, True)
+            mstrError = ex.Message
+            AddToLog(mstrError)
             Return False
         End Try
     End Function
@@ -536,6 +541,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(StrError)
+            cnnAwsSnapshotSQL.Close()
             Return False
         End Try
 
@@ -544,6 +550,8 @@ Public Class ClsEDI
     ''' Builds a header line and then one line per row of mdtSOL, from whatever the last
     ''' LoadCDRSalesOrderLines call loaded. For example, Category Dairy, Class Milk, Item Whole
     ''' Gallon, UPC 0123, Qty 2, UOM EA, Price 7.98 gives: Dairy,Milk,Whole Gallon,'0123',2,EA,7.98.
+    ''' A name with a comma is written between double quotes, so Rye Loaf, Sliced gives
+    ''' "Rye Loaf, Sliced".
     ''' On error the exception message is returned in place of the CSV text, and CreateFile writes
     ''' that message into the file.
     ''' </summary>
@@ -552,16 +560,16 @@ Public Class ClsEDI
         Try
             strTemp += "Category,Class,Item,UPC,Qty,UOM,Price" & vbNewLine
             For I = 0 To mdtSOL.Rows.Count - 1
-                strTemp += mdtSOL.Rows(I)("Category").ToString
-                strTemp += "," & mdtSOL.Rows(I)("Class").ToString
-                strTemp += "," & mdtSOL.Rows(I)("Item").ToString
+                strTemp += StrCsvField(mdtSOL.Rows(I)("Category"))
+                strTemp += "," & StrCsvField(mdtSOL.Rows(I)("Class"))
+                strTemp += "," & StrCsvField(mdtSOL.Rows(I)("Item"))
                 ' The UPC is written between single quotes, so a line with no scan code gets two
                 ' quotes and nothing between them.
                 strTemp += ",'" & mdtSOL.Rows(I)("UPC").ToString & "'"
                 strTemp += "," & mdtSOL.Rows(I)("Qty").ToString
                 ' This column order must stay the same as the header above and the Fields list in
                 ' StrDescCDRSalesCSV.
-                strTemp += "," & mdtSOL.Rows(I)("UOM").ToString
+                strTemp += "," & StrCsvField(mdtSOL.Rows(I)("UOM"))
                 strTemp += "," & mdtSOL.Rows(I)("Price").ToString & vbNewLine
             Next
         Catch ex As Exception
@@ -570,10 +578,19 @@ Public Class ClsEDI
         Return strTemp
     End Function
     ''' <summary>
+    ''' Quotes a CSV field that holds a comma, a double quote or a line break, doubling its double
+    ''' quotes, so that it stays one column.
+    ''' </summary>
+    Private Function StrCsvField(pobjValue As Object) As String
+        Dim strValue As String = pobjValue.ToString
+        If strValue.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return strValue
+        Return """" & strValue.Replace("""", """""") & """"
+    End Function
+    ''' <summary>
     ''' Builds a MIME email with the CSV attached, base64-encodes it, and posts it as an SES
     ''' SendRawEmail request to us-east-1. The request is signed with the company key as the access
     ''' key and the verification value as the secret key. Returns True only when SES answers with
-    ''' HTTP 200. Any failure empties the log.
+    ''' HTTP 200. Any failure goes to StrError and the log.
     ''' </summary>
     Private Function InternalEmailFileForCDRSimpleCSV(pobjCompany As ClsCompany, pobjCustomer As ClsCustomer, pintOrderID As Integer, pstrPathFile As String) As Boolean
 
@@ -635,7 +652,7 @@ Public Class ClsEDI
             ' Example: US-EAST
             success = rest.Connect("email.us-east-1.amazonaws.com", port, bAutoReconnect, bUseTls)
             If (success <> True) Then
-                Throw New Exception(glob.LastErrorText)
+                Throw New Exception(rest.LastErrorText)
             End If
 
             Dim authAws As New Chilkat.AuthAws
@@ -671,7 +688,8 @@ Public Class ClsEDI
             Return True
 
         Catch ex As Exception
-            AddToLog(ex.Message, True)
+            mstrError = ex.Message
+            AddToLog(mstrError)
             Return False
         End Try
     End Function

@@ -167,7 +167,7 @@ Public Class FrmMain
 
         ldiaForm.ShowDialog()
 
-        ldiaForm.Close()
+        ldiaForm.Dispose()
 
         ' The company is reloaded as well, because LoadCompanySettings depends on the company ID
         ' that the database dialog may change.
@@ -181,7 +181,7 @@ Public Class FrmMain
 
         lfrmForm.ShowDialog()
 
-        lfrmForm.Close()
+        lfrmForm.Dispose()
 
         LoadCompanySettings()
     End Sub
@@ -191,7 +191,7 @@ Public Class FrmMain
 
         lfrmForm.ShowDialog()
 
-        lfrmForm.Close()
+        lfrmForm.Dispose()
     End Sub
 
     Private Sub LoadCompanySettings()
@@ -260,7 +260,7 @@ Public Class FrmMain
 
             'Sets lrestAWS to connect to amazon API
             lblnSuccess = lrestAWS.Connect("email.us-east-1.amazonaws.com", lintPort, lblnSSL, lblnAutoReconnect)
-            If Not lblnSuccess Then Throw New Exception(lglobTest.LastErrorText)
+            If Not lblnSuccess Then Throw New Exception(lrestAWS.LastErrorText)
 
             'sets aws authorization data
             Dim lauthKey As New Chilkat.AuthAws
@@ -327,7 +327,7 @@ Public Class FrmMain
 
         lfrmForm.ShowDialog()
 
-        lfrmForm.Close()
+        lfrmForm.Dispose()
 
         LoadCustomers()
     End Sub
@@ -434,7 +434,7 @@ Public Class FrmMain
 
             'Sets lrestAWS to connect to amazon API
             lblnSuccess = lrestAWS.Connect("email.us-east-1.amazonaws.com", lintPort, lblnSSL, lblnAutoReconnect)
-            If Not lblnSuccess Then Throw New Exception(lglobTest.LastErrorText)
+            If Not lblnSuccess Then Throw New Exception(lrestAWS.LastErrorText)
 
             'sets aws authorization data
             Dim lauthKey As New Chilkat.AuthAws
@@ -492,7 +492,7 @@ Public Class FrmMain
 
         lfrmForm.ShowDialog()
 
-        lfrmForm.Close()
+        lfrmForm.Dispose()
     End Sub
 
     Private Function LoadScheduleSettings() As Boolean
@@ -536,7 +536,7 @@ Public Class FrmMain
     End Sub
 
     Private Sub BtnClearLog_Click(sender As Object, e As EventArgs) Handles btnClearLog.Click
-        rtbEmailLog.Text = ""
+        ClearEmailLog()
 
         mobjEDI.ClearLog()
     End Sub
@@ -768,7 +768,7 @@ Public Class FrmMain
                 Dim lstrFileName As String = mobjEDI.CreateFile(mobjCompany.IntCompanyID, lintOrderID, lstrResult)
 
                 If lstrFileName = "" Then
-                    rtbEmailLog.Text &= "Could Not create file." & vbNewLine
+                    Throw New Exception("Could Not create file.")
                 End If
 
                 rtbEmailLog.Text &= "Create File: " & lstrFileName & vbNewLine

@@ -156,7 +156,7 @@ Public Class FrmProduct
             ' request paths hold only the object key.
             rest.Host = "seltavo-images.s3.amazonaws.com"
 
-            bSuccess = rest.SendReqNoBody("HEAD", "/000258109500.jpg")
+            bSuccess = rest.SendReqNoBody("HEAD", "/" & pstrUPC & ".jpg")
             If (bSuccess <> True) Then
                 Throw New System.Exception(rest.LastErrorText)
             End If

@@ -175,13 +175,13 @@ Public Class ClsGlobalSettings
                 ' "13.5" gives 14.
                 mintTMInventoryPostSeconds = Val(strJunk)
             Else
-                mintTMInventoryPostSeconds = 14
+                mintTMInventoryPostSeconds = 13
             End If
             strJunk = ""
             If LoadRegistryValueWithEncryption("TMDailyPostMinutes", strJunk, mintTMDailyPostMinutes, mstrError) Then
                 mintTMDailyPostMinutes = Val(strJunk)
             Else
-                mintTMDailyPostMinutes = 34
+                mintTMDailyPostMinutes = 33
             End If
 
             strJunk = ""
@@ -208,7 +208,7 @@ Public Class ClsGlobalSettings
             If LoadRegistryValueWithEncryption("UseCloud", strJunk, mblnUseCloud, mstrError) Then
                 mblnUseCloud = CBool(strJunk)
             Else
-                mblnUseCloud = True
+                mblnUseCloud = False
             End If
             gblnUseCloud = mblnUseCloud
 

@@ -39,7 +39,8 @@ Module modGlobal
 
     ''' <summary>
     ''' A non-blank gstrDBUser sets gblnCnnTrusted to False for good. Every later read returns the
-    ''' SQL login string, even after the user name is cleared.
+    ''' SQL login string: gstrDBUser with gstrDBPass, or the built-in sa login while the user name
+    ''' is blank.
     ''' </summary>
     Public ReadOnly Property gstrAdminCnn() As String
         Get
@@ -50,7 +51,7 @@ Module modGlobal
             If gblnCnnTrusted = True Then
                 Return gstrCnnTrusted
             Else
-                Return "Data Source=" & gclsSLSettings.StrDBServerName & ";Database=" & gclsSLSettings.StrDatabaseName & ";User ID=sa; password=YOUR_DB_PASSWORD;"
+                Return "Data Source=" & gclsSLSettings.StrDBServerName & ";Database=" & gclsSLSettings.StrDatabaseName & ";User ID=" & If(gstrDBUser.Trim <> "", gstrDBUser, "sa") & "; password=" & If(gstrDBUser.Trim <> "", gstrDBPass, "YOUR_DB_PASSWORD") & ";"
             End If
         End Get
     End Property

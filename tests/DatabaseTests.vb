@@ -44,6 +44,28 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub SuppliedDatabaseLoginIsUsed()
+        gstrDBUser = "loader"
+        gstrDBPass = "secret"
+        Try
+            Assert.Contains("User ID=loader; password=secret;", gstrAdminCnn)
+        Finally
+            gstrDBUser = ""
+            gstrDBPass = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RefusedInvoiceEmailGivesItsReason()
+        Dim objCompany As New ClsCompany
+        Assert.True(objCompany.LoadFromSupplyLogic())
+        Dim objEDI As New ClsEDI
+        Assert.False(objEDI.EmailFile(objCompany, New ClsCustomer, 9001, ""))
+        Assert.Contains("not unlocked", objEDI.StrError)
+        Assert.Contains("not unlocked", objEDI.StrLog)
+    End Sub
+
+    <Fact>
     Public Sub FailingStatementReachesTheLog()
         ExecuteSql("alter table salesorder rename to salesorder_away")
         Try

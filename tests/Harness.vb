@@ -44,7 +44,7 @@ Module modHarness
             insert into customer values (107, 5007, 'Other Class', 'O', '7 Oak', null, 'Waco', 1, '76701', '555-0107', 'other@shop.example', 'R-7', 'T-7', 1, 1);
             insert into category values (1, 'Dairy'), (2, 'Bakery');
             insert into class values (1, 'Milk'), (2, 'Bread');
-            insert into item values (1, 'Whole Gallon', 1, 1, 'EA', 'CS', 'PL', 'TR'), (2, 'Rye Loaf', 2, 2, 'EA', 'BX', 'PL', 'TR');
+            insert into item values (1, 'Whole Gallon', 1, 1, 'EA', 'CS', 'PL', 'TR'), (2, 'Rye Loaf, Sliced', 2, 2, 'EA', 'BX', 'PL', 'TR');
             insert into scancode values (1, 1, '000258109500'), (1, 3, '100258109500'), (2, 1, '000111');
             insert into salesorder values (9001, 102, 5, '2026-12-01 10:00:00', 11.48, null), (9002, 101, 6, '2026-12-02 10:00:00', 30, null),
                 (9003, 101, 4, '2026-12-03 10:00:00', 1, null), (9004, 102, 6, '2026-11-01 10:00:00', 2, '2026-11-02 08:00:00'),

@@ -173,7 +173,7 @@ Public Class MainWindowTests
         Assert.Equal("Invoice from Acme Supply", objMail.GetProperty("subject").GetString)
         Dim objAttachment As Text.Json.JsonElement = objMail.GetProperty("attachments")(0)
         Assert.Equal("102-9001.CSV", objAttachment.GetProperty("filename").GetString)
-        Assert.Equal("Category,Class,Item,UPC,Qty,UOM,Price" & vbCrLf & "Bakery,Bread,Rye Loaf,'',1,BX,3.5" & vbCrLf & "Dairy,Milk,Whole Gallon,'000258109500',2,EA,7.98" & vbCrLf,
+        Assert.Equal("Category,Class,Item,UPC,Qty,UOM,Price" & vbCrLf & "Bakery,Bread,""Rye Loaf, Sliced"",'',1,BX,3.5" & vbCrLf & "Dairy,Milk,Whole Gallon,'000258109500',2,EA,7.98" & vbCrLf,
                      Text.Encoding.UTF8.GetString(Convert.FromBase64String(objAttachment.GetProperty("content").GetString)))
     End Sub
 
