@@ -26,9 +26,9 @@ Partial Class FrmCompany
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.dgSL = New System.Windows.Forms.DataGridView()
         Me.grpCloud = New System.Windows.Forms.GroupBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnExport = New System.Windows.Forms.Button()
         Me.btnCreate = New System.Windows.Forms.Button()
-        Me.rtbDy = New System.Windows.Forms.RichTextBox()
+        Me.rtbCloud = New System.Windows.Forms.RichTextBox()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.rtbLog = New System.Windows.Forms.RichTextBox()
         Me.GroupBox1.SuspendLayout()
@@ -69,9 +69,9 @@ Partial Class FrmCompany
         Me.grpCloud.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.grpCloud.Controls.Add(Me.Button1)
+        Me.grpCloud.Controls.Add(Me.btnExport)
         Me.grpCloud.Controls.Add(Me.btnCreate)
-        Me.grpCloud.Controls.Add(Me.rtbDy)
+        Me.grpCloud.Controls.Add(Me.rtbCloud)
         Me.grpCloud.Location = New System.Drawing.Point(12, 200)
         Me.grpCloud.Name = "grpCloud"
         Me.grpCloud.Size = New System.Drawing.Size(632, 312)
@@ -79,14 +79,14 @@ Partial Class FrmCompany
         Me.grpCloud.TabStop = False
         Me.grpCloud.Text = "Cloud"
         '
-        'Button1
+        'btnExport
         '
-        Me.Button1.Location = New System.Drawing.Point(488, 48)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(138, 23)
-        Me.Button1.TabIndex = 2
-        Me.Button1.Text = "Export to Cloud"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnExport.Location = New System.Drawing.Point(488, 48)
+        Me.btnExport.Name = "btnExport"
+        Me.btnExport.Size = New System.Drawing.Size(138, 23)
+        Me.btnExport.TabIndex = 2
+        Me.btnExport.Text = "Export to Cloud"
+        Me.btnExport.UseVisualStyleBackColor = True
         '
         'btnCreate
         '
@@ -97,16 +97,16 @@ Partial Class FrmCompany
         Me.btnCreate.Text = "Create Table"
         Me.btnCreate.UseVisualStyleBackColor = True
         '
-        'rtbDy
+        'rtbCloud
         '
-        Me.rtbDy.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.rtbCloud.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.rtbDy.Location = New System.Drawing.Point(15, 19)
-        Me.rtbDy.Name = "rtbDy"
-        Me.rtbDy.Size = New System.Drawing.Size(467, 241)
-        Me.rtbDy.TabIndex = 0
-        Me.rtbDy.Text = ""
+        Me.rtbCloud.Location = New System.Drawing.Point(15, 19)
+        Me.rtbCloud.Name = "rtbCloud"
+        Me.rtbCloud.Size = New System.Drawing.Size(467, 241)
+        Me.rtbCloud.TabIndex = 0
+        Me.rtbCloud.Text = ""
         '
         'GroupBox3
         '
@@ -153,9 +153,9 @@ Partial Class FrmCompany
     Friend WithEvents GroupBox1 As GroupBox
     Friend WithEvents dgSL As DataGridView
     Friend WithEvents grpCloud As GroupBox
-    Friend WithEvents rtbDy As RichTextBox
+    Friend WithEvents rtbCloud As RichTextBox
     Friend WithEvents GroupBox3 As GroupBox
     Friend WithEvents rtbLog As RichTextBox
     Friend WithEvents btnCreate As Button
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btnExport As Button
 End Class

@@ -131,7 +131,7 @@ Public Class FrmCompany
                 If Not mobjCompany.LoadFromCloud(gclsSLSettings.IntCompanyID) Then Throw New Exception(mobjCompany.StrLog)
 
                 ' Display the results
-                rtbDy.Text = mobjCompany.StrResult
+                rtbCloud.Text = mobjCompany.StrResult
 
             End If
 
@@ -166,14 +166,14 @@ Public Class FrmCompany
     ''' <summary>
     ''' Shows the exported JSON in place of the cloud result shown on load.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub BtnExport_Click(sender As Object, e As EventArgs) Handles btnExport.Click
 
         Try
 
             If Not mobjCompany.AddFromSL Then Throw New Exception(mobjCompany.StrLog)
 
             ' Display the results
-            rtbDy.Text = mobjCompany.JsonData
+            rtbCloud.Text = mobjCompany.JsonData
 
         Catch ex As Exception
 

@@ -25,7 +25,7 @@ Partial Class frmCustomers
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmCustomers))
         Me.GroupBox4 = New System.Windows.Forms.GroupBox()
         Me.dgSL = New System.Windows.Forms.DataGridView()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnAddCustomers = New System.Windows.Forms.Button()
         Me.btnCreateTable = New System.Windows.Forms.Button()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.rtbLog = New System.Windows.Forms.RichTextBox()
@@ -43,7 +43,7 @@ Partial Class frmCustomers
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.GroupBox4.Controls.Add(Me.dgSL)
-        Me.GroupBox4.Controls.Add(Me.Button1)
+        Me.GroupBox4.Controls.Add(Me.btnAddCustomers)
         Me.GroupBox4.Controls.Add(Me.btnCreateTable)
         Me.GroupBox4.Location = New System.Drawing.Point(12, 12)
         Me.GroupBox4.Name = "GroupBox4"
@@ -66,15 +66,15 @@ Partial Class frmCustomers
         Me.dgSL.Size = New System.Drawing.Size(650, 151)
         Me.dgSL.TabIndex = 7
         '
-        'Button1
+        'btnAddCustomers
         '
-        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button1.Location = New System.Drawing.Point(97, 176)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(87, 23)
-        Me.Button1.TabIndex = 6
-        Me.Button1.Text = "Add Customer"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnAddCustomers.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnAddCustomers.Location = New System.Drawing.Point(97, 176)
+        Me.btnAddCustomers.Name = "btnAddCustomers"
+        Me.btnAddCustomers.Size = New System.Drawing.Size(87, 23)
+        Me.btnAddCustomers.TabIndex = 6
+        Me.btnAddCustomers.Text = "Add Customer"
+        Me.btnAddCustomers.UseVisualStyleBackColor = True
         '
         'btnCreateTable
         '
@@ -149,7 +149,7 @@ Partial Class frmCustomers
     End Sub
 
     Friend WithEvents GroupBox4 As GroupBox
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btnAddCustomers As Button
     Friend WithEvents btnCreateTable As Button
     Friend WithEvents GroupBox2 As GroupBox
     Friend WithEvents rtbLog As RichTextBox

@@ -103,7 +103,7 @@ Public Class frmCustomers
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub BtnAddCustomers_Click(sender As Object, e As EventArgs) Handles btnAddCustomers.Click
         Try
             If Not mobjCustomers.AddFromSL Then
                 Throw New Exception(mobjCustomers.StrLog)

@@ -15,8 +15,8 @@ Public Class SettingsFormTests
                                                            Dim objForm As FrmCompany = CType(f, FrmCompany)
                                                            Assert.Equal("Acme Supply", CType(objForm.dgSL.DataSource, DataTable).Rows(0)("Company"))
                                                            objForm.btnCreate.PerformClick()
-                                                           objForm.Button1.PerformClick()
-                                                           Assert.Contains("""Company"": ""Acme Supply""", objForm.rtbDy.Text.Replace(" :", ":"))
+                                                           objForm.btnExport.PerformClick()
+                                                           Assert.Contains("""Company"": ""Acme Supply""", objForm.rtbCloud.Text.Replace(" :", ":"))
                                                        End Sub)
         End Using
         Dim objCloud As New ClsCompany
@@ -32,7 +32,7 @@ Public Class SettingsFormTests
         ExecuteSql("update company set Company = 'Renamed In Database'")
         Using objMain As FrmMain = OpenMain()
             Assert.Contains("Company: Acme Supply", ListItems(objMain.lbxCompany))
-            OpenMenu(objMain.CompanyToolStripMenuItem, Sub(f) Assert.Contains("Acme Supply", CType(f, FrmCompany).rtbDy.Text))
+            OpenMenu(objMain.CompanyToolStripMenuItem, Sub(f) Assert.Contains("Acme Supply", CType(f, FrmCompany).rtbCloud.Text))
         End Using
     End Sub
 
@@ -44,7 +44,7 @@ Public Class SettingsFormTests
                                                              Dim objForm As frmCustomers = CType(f, frmCustomers)
                                                              Assert.Equal(3, CType(objForm.dgSL.DataSource, DataTable).Rows.Count)
                                                              objForm.btnCreateTable.PerformClick()
-                                                             objForm.Button1.PerformClick()
+                                                             objForm.btnAddCustomers.PerformClick()
                                                              Assert.Contains("Customers added", objForm.rtbLog.Text)
                                                          End Sub)
         End Using
