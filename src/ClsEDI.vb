@@ -126,14 +126,14 @@ Public Class ClsEDI
     Public Function LoadUnsentInvoiceData() As Boolean
         Dim strSQL As String = ""
         Dim dtrReader As SqlClient.SqlDataReader
-        Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
-        Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
+        Dim cnnSupplyLogic As New SqlClient.SqlConnection
+        Dim cmdSupplyLogic As New SqlClient.SqlCommand
         Try
             'Connect to database
             Try
-                cnnAwsSnapshotSQL.ConnectionString = gstrAdminCnn
-                cnnAwsSnapshotSQL.Open()
-                If cnnAwsSnapshotSQL.State <> ConnectionState.Open Then Throw New Exception(cnnAwsSnapshotSQL.State.ToString)
+                cnnSupplyLogic.ConnectionString = gstrAdminCnn
+                cnnSupplyLogic.Open()
+                If cnnSupplyLogic.State <> ConnectionState.Open Then Throw New Exception(cnnSupplyLogic.State.ToString)
             Catch oleEx As OleDb.OleDbException
                 Throw New Exception(oleEx.Message)
             Catch safeEx As InvalidExpressionException
@@ -168,8 +168,8 @@ Public Class ClsEDI
                 If strSQL.Trim.Length = 0 Then
                     Throw New Exception("Problem with SQL query: " & Today)
                 End If
-                csmAwsSnapshotSQL = New SqlClient.SqlCommand(strSQL, cnnAwsSnapshotSQL)
-                dtrReader = csmAwsSnapshotSQL.ExecuteReader()
+                cmdSupplyLogic = New SqlClient.SqlCommand(strSQL, cnnSupplyLogic)
+                dtrReader = cmdSupplyLogic.ExecuteReader()
             Catch ex As Exception
                 mstrError = ex.Message
                 Throw New Exception("Problem with SQL reader: " & Today & ": " & StrError)
@@ -194,9 +194,9 @@ Public Class ClsEDI
 
             'Close connection
             Try
-                cnnAwsSnapshotSQL.Close()
-                cnnAwsSnapshotSQL.Dispose()
-                cnnAwsSnapshotSQL = Nothing
+                cnnSupplyLogic.Close()
+                cnnSupplyLogic.Dispose()
+                cnnSupplyLogic = Nothing
                 ' This Return skips the one below. That one is only reached when closing throws,
                 ' so a close failure is logged but the method still reports success.
                 Return True
@@ -210,7 +210,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
-            cnnAwsSnapshotSQL.Close()
+            cnnSupplyLogic.Close()
             Return False
         End Try
 
@@ -227,14 +227,14 @@ Public Class ClsEDI
     Public Function LoadSentInvoiceData() As Boolean
         Dim strSQL As String = ""
         Dim dtrReader As SqlClient.SqlDataReader
-        Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
-        Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
+        Dim cnnSupplyLogic As New SqlClient.SqlConnection
+        Dim cmdSupplyLogic As New SqlClient.SqlCommand
         Try
             'Connect to database
             Try
-                cnnAwsSnapshotSQL.ConnectionString = gstrAdminCnn
-                cnnAwsSnapshotSQL.Open()
-                If cnnAwsSnapshotSQL.State <> ConnectionState.Open Then Throw New Exception(cnnAwsSnapshotSQL.State.ToString)
+                cnnSupplyLogic.ConnectionString = gstrAdminCnn
+                cnnSupplyLogic.Open()
+                If cnnSupplyLogic.State <> ConnectionState.Open Then Throw New Exception(cnnSupplyLogic.State.ToString)
             Catch oleEx As OleDb.OleDbException
                 Throw New Exception(oleEx.Message)
             Catch safeEx As InvalidExpressionException
@@ -260,8 +260,8 @@ Public Class ClsEDI
                 If strSQL.Trim.Length = 0 Then
                     Throw New Exception("Problem with SQL query: " & Today)
                 End If
-                csmAwsSnapshotSQL = New SqlClient.SqlCommand(strSQL, cnnAwsSnapshotSQL)
-                dtrReader = csmAwsSnapshotSQL.ExecuteReader()
+                cmdSupplyLogic = New SqlClient.SqlCommand(strSQL, cnnSupplyLogic)
+                dtrReader = cmdSupplyLogic.ExecuteReader()
             Catch ex As Exception
                 mstrError = ex.Message
                 Throw New Exception("Problem with SQL reader: " & Today & ": " & StrError)
@@ -283,9 +283,9 @@ Public Class ClsEDI
 
             'Close connection
             Try
-                cnnAwsSnapshotSQL.Close()
-                cnnAwsSnapshotSQL.Dispose()
-                cnnAwsSnapshotSQL = Nothing
+                cnnSupplyLogic.Close()
+                cnnSupplyLogic.Dispose()
+                cnnSupplyLogic = Nothing
                 Return True
             Catch ex As Exception
                 mstrError = ex.Message
@@ -297,7 +297,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
-            cnnAwsSnapshotSQL.Close()
+            cnnSupplyLogic.Close()
             Return False
         End Try
 
@@ -311,14 +311,14 @@ Public Class ClsEDI
         Dim strSQL As String = ""
 
         'Declarations
-        Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
-        Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
+        Dim cnnSupplyLogic As New SqlClient.SqlConnection
+        Dim cmdSupplyLogic As New SqlClient.SqlCommand
         Try
             'Connect to database
             Try
-                cnnAwsSnapshotSQL.ConnectionString = gstrAdminCnn
-                cnnAwsSnapshotSQL.Open()
-                If cnnAwsSnapshotSQL.State <> ConnectionState.Open Then Throw New Exception(cnnAwsSnapshotSQL.State.ToString)
+                cnnSupplyLogic.ConnectionString = gstrAdminCnn
+                cnnSupplyLogic.Open()
+                If cnnSupplyLogic.State <> ConnectionState.Open Then Throw New Exception(cnnSupplyLogic.State.ToString)
             Catch oleEx As OleDb.OleDbException
                 Throw New Exception(oleEx.Message)
             Catch safeEx As InvalidExpressionException
@@ -337,9 +337,9 @@ Public Class ClsEDI
                 If strSQL.Trim.Length = 0 Then
                     Throw New Exception("Problem with SQL query: " & Today)
                 End If
-                csmAwsSnapshotSQL = New SqlClient.SqlCommand(strSQL, cnnAwsSnapshotSQL)
-                csmAwsSnapshotSQL.Parameters.AddWithValue("@OrderID", pintOrderID)
-                Dim intResult As Integer = csmAwsSnapshotSQL.ExecuteNonQuery()
+                cmdSupplyLogic = New SqlClient.SqlCommand(strSQL, cnnSupplyLogic)
+                cmdSupplyLogic.Parameters.AddWithValue("@OrderID", pintOrderID)
+                Dim intResult As Integer = cmdSupplyLogic.ExecuteNonQuery()
             Catch ex As Exception
                 mstrError = ex.Message
                 Throw New Exception("Problem with SQL reader: " & Today & ": " & StrError)
@@ -347,9 +347,9 @@ Public Class ClsEDI
 
             'Close connection
             Try
-                cnnAwsSnapshotSQL.Close()
-                cnnAwsSnapshotSQL.Dispose()
-                cnnAwsSnapshotSQL = Nothing
+                cnnSupplyLogic.Close()
+                cnnSupplyLogic.Dispose()
+                cnnSupplyLogic = Nothing
                 Return True
             Catch ex As Exception
                 mstrError = ex.Message
@@ -361,7 +361,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
-            cnnAwsSnapshotSQL.Close()
+            cnnSupplyLogic.Close()
             Return False
         End Try
     End Function
@@ -464,14 +464,14 @@ Public Class ClsEDI
     Private Function LoadCDRSalesOrderLines(pstrInvoice As String) As Boolean
         Dim strSQL As String = ""
         Dim dtrReader As SqlClient.SqlDataReader
-        Dim cnnAwsSnapshotSQL As New SqlClient.SqlConnection
-        Dim csmAwsSnapshotSQL As New SqlClient.SqlCommand
+        Dim cnnSupplyLogic As New SqlClient.SqlConnection
+        Dim cmdSupplyLogic As New SqlClient.SqlCommand
         Try
             'Connect to database
             Try
-                cnnAwsSnapshotSQL.ConnectionString = gstrAdminCnn
-                cnnAwsSnapshotSQL.Open()
-                If cnnAwsSnapshotSQL.State <> ConnectionState.Open Then AddToLog(cnnAwsSnapshotSQL.State.ToString)
+                cnnSupplyLogic.ConnectionString = gstrAdminCnn
+                cnnSupplyLogic.Open()
+                If cnnSupplyLogic.State <> ConnectionState.Open Then AddToLog(cnnSupplyLogic.State.ToString)
             Catch oleEx As OleDb.OleDbException
                 Throw New Exception(oleEx.Message)
             Catch safeEx As InvalidExpressionException
@@ -503,9 +503,9 @@ Public Class ClsEDI
                 If strSQL.Trim.Length = 0 Then
                     AddToLog("Problem with SQL query: " & Today)
                 End If
-                csmAwsSnapshotSQL = New SqlClient.SqlCommand(strSQL, cnnAwsSnapshotSQL)
-                csmAwsSnapshotSQL.Parameters.AddWithValue("@Invoice", pstrInvoice)
-                dtrReader = csmAwsSnapshotSQL.ExecuteReader()
+                cmdSupplyLogic = New SqlClient.SqlCommand(strSQL, cnnSupplyLogic)
+                cmdSupplyLogic.Parameters.AddWithValue("@Invoice", pstrInvoice)
+                dtrReader = cmdSupplyLogic.ExecuteReader()
             Catch ex As Exception
                 mstrError = ex.Message
                 Throw New Exception("Problem with SQL reader: " & Today & ": " & StrError)
@@ -527,9 +527,9 @@ Public Class ClsEDI
 
             'Close connection
             Try
-                cnnAwsSnapshotSQL.Close()
-                cnnAwsSnapshotSQL.Dispose()
-                cnnAwsSnapshotSQL = Nothing
+                cnnSupplyLogic.Close()
+                cnnSupplyLogic.Dispose()
+                cnnSupplyLogic = Nothing
                 Return True
             Catch ex As Exception
                 mstrError = ex.Message
@@ -541,7 +541,7 @@ Public Class ClsEDI
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(StrError)
-            cnnAwsSnapshotSQL.Close()
+            cnnSupplyLogic.Close()
             Return False
         End Try
 
