@@ -458,14 +458,12 @@ Public Class ClsCustomers
             oDoc.Add("Email", prow("Email").ToString)
             oDoc.Add("ResaleLicense", prow("ResaleLicense").ToString)
             oDoc.Add("TobLicense", prow("TobLicense").ToString)
-            Dim retDoc As Document = oDoc
-            Return retDoc
+            Return oDoc
         Catch ex As Exception
             mstrError = ex.Message
             AddToLog(mstrError)
             ' On failure the document is empty, so it has no CustomerID or Customer key.
-            Dim retDoc As Document = New Document
-            Return retDoc
+            Return New Document
         End Try
 
     End Function

@@ -305,7 +305,7 @@ Public Class ClsEDI
     ''' <summary>
     ''' Sets EDIDate to the database server's clock (getdate). pintOrderID has no declared type, so
     ''' the parameter type follows whatever value the caller passes. The method returns True even
-    ''' when no row matches, because intResult is never checked.
+    ''' when no row matches, because the count of updated rows is never checked.
     ''' </summary>
     Public Function InternalUpdateOrder(pintOrderID) As Boolean
         Dim strSQL As String = ""
@@ -339,7 +339,7 @@ Public Class ClsEDI
                 End If
                 cmdSupplyLogic = New SqlClient.SqlCommand(strSQL, cnnSupplyLogic)
                 cmdSupplyLogic.Parameters.AddWithValue("@OrderID", pintOrderID)
-                Dim intResult As Integer = cmdSupplyLogic.ExecuteNonQuery()
+                cmdSupplyLogic.ExecuteNonQuery()
             Catch ex As Exception
                 mstrError = ex.Message
                 Throw New Exception("Problem with SQL reader: " & Today & ": " & StrError)
@@ -623,7 +623,7 @@ Public Class ClsEDI
             Dim email As New Chilkat.Email
             email.Subject = "Invoice from " & pobjCompany.StrCompany
             email.SetHtmlBody("<html><body><p>Invoice: <b>" & pintOrderID & "</b></p><p>Thank you for your business!</p></body></html>")
-            Dim strContentType As String = email.AddFileAttachment(pstrPathFile)
+            email.AddFileAttachment(pstrPathFile)
             If email.LastMethodSuccess <> True Then
                 Throw New Exception(email.LastErrorText)
             End If

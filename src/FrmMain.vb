@@ -727,8 +727,8 @@ Public Class FrmMain
             Dim lintCompanyID As Integer = 0
             Dim lintOrderID As Integer = 0
 
-            Dim lstrDirUnix As String = "[CID]-[OID].CSV"
-            Dim lstrResult As String = lstrDirUnix
+            Dim lstrFileNameTemplate As String = "[CID]-[OID].CSV"
+            Dim lstrResult As String = lstrFileNameTemplate
             Dim lintCustomerID As Integer = 0
 
             ' The steps for each row go in a fixed order: load the customer, check the email,
@@ -761,7 +761,7 @@ Public Class FrmMain
                 lintOrderID = mobjEDI.DtUnsentSOs.Rows(lintRow).Item("OrderID")
                 ' The template is copied again for each row because Replace returns a new string.
                 ' CustomerID 12 and OrderID 3456 give "12-3456.CSV".
-                lstrResult = lstrDirUnix
+                lstrResult = lstrFileNameTemplate
                 lstrResult = lstrResult.Replace("[CID]", lintCustomerID)
                 lstrResult = lstrResult.Replace("[OID]", lintOrderID)
 

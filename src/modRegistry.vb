@@ -169,7 +169,6 @@ Module modRegistry
     Private Function RegistryEncrypt(pstrValueName) As String
 
         Try
-            Dim pstrName As String = pstrValueName
             Return EncryptNumbers(pstrValueName)
 
         Catch ex As Exception
@@ -182,7 +181,6 @@ Module modRegistry
     Private Function RegistryDecrypt(pstrValueName) As String
 
         Try
-            Dim pstrName As String = pstrValueName
             Return DecryptNumbers(pstrValueName)
 
         Catch ex As Exception
