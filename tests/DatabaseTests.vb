@@ -7,17 +7,13 @@ Public Class DatabaseTests
         SeedDatabase()
     End Sub
 
-    Private Function OrderIDs(pdtOrders As DataTable) As String()
-        Return pdtOrders.Rows.Cast(Of DataRow).Select(Function(r) r("OrderID").ToString).ToArray
-    End Function
-
     <Fact>
     Public Sub UnsentAndSentListsHoldInvoicedOrdersOfActiveEdiCustomers()
         Dim objEDI As New ClsEDI
         Assert.True(objEDI.LoadUnsentInvoiceData())
-        Assert.Equal({"9001", "9002"}, OrderIDs(objEDI.DtUnsentSOs))
+        Assert.Equal({"9001", "9002"}, Column(objEDI.DtUnsentSOs, "OrderID"))
         Assert.True(objEDI.LoadSentInvoiceData())
-        Assert.Equal({"9004"}, OrderIDs(objEDI.DtSentSOs))
+        Assert.Equal({"9004"}, Column(objEDI.DtSentSOs, "OrderID"))
     End Sub
 
     <Fact>
@@ -26,8 +22,8 @@ Public Class DatabaseTests
         Assert.True(objEDI.InternalUpdateOrder(9001))
         objEDI.LoadUnsentInvoiceData()
         objEDI.LoadSentInvoiceData()
-        Assert.Equal({"9002"}, OrderIDs(objEDI.DtUnsentSOs))
-        Assert.Equal({"9004", "9001"}, OrderIDs(objEDI.DtSentSOs))
+        Assert.Equal({"9002"}, Column(objEDI.DtUnsentSOs, "OrderID"))
+        Assert.Equal({"9004", "9001"}, Column(objEDI.DtSentSOs, "OrderID"))
     End Sub
 
     <Fact>

@@ -76,8 +76,12 @@ Module modHarness
         Return pobjList.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray
     End Function
 
+    Function Column(pdtTable As DataTable, pstrColumn As String) As String()
+        Return pdtTable.Rows.Cast(Of DataRow).Select(Function(r) r(pstrColumn).ToString).ToArray
+    End Function
+
     Function Column(pobjGrid As DataGridView, pstrColumn As String) As String()
-        Return CType(pobjGrid.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(pstrColumn).ToString).ToArray
+        Return Column(CType(pobjGrid.DataSource, DataTable), pstrColumn)
     End Function
 
     ''' <summary>
